@@ -148,7 +148,7 @@ Partial Class frmUninstall
 		If System.IO.Directory.Exists(strCommonAppData) Then
 			' This drops the last path segment. For example, "C:\Documents and Settings\All
 			' Users\Application Data" becomes "C:\Documents and Settings\All Users".
-			strCommonAppData = Mid(strCommonAppData, 1, strCommonAppData.LastIndexOf("\"))
+			strCommonAppData = Mid(strCommonAppData, 1, strCommonAppData.LastIndexOf(System.IO.Path.DirectorySeparatorChar))
 			strMainMenu = strCommonAppData & "\Desktop"
 			If System.IO.Directory.Exists(strMainMenu) Then
 				System.IO.File.Delete(strMainMenu & "\" & ProductName & ".lnk")
