@@ -112,10 +112,14 @@ Partial Class frmUninstall
 			rkey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Uninstall", True)
 			Try
 				' The exception for a missing subkey is swallowed, so an absent entry is not
-				' an error.
-				rkey.DeleteSubKey(ProductName, True)
-			Catch ex As Exception
+				' an error. Any other failure is shown and the program ends without success.
+				rkey.DeleteSubKeyTree(ProductName, True)
+			Catch ex As ArgumentException
 				'Sub key not found 
+			Catch ex As Exception
+				MsgBox(ex.Message, MsgBoxStyle.Critical, msProductName)
+				System.Windows.Forms.Application.Exit()
+				End
 			End Try
 			rkey.Close()
 		End If

@@ -53,10 +53,21 @@ Public Class UnInstallTests
 		End Using
 	End Function
 
+	' Runs the uninstall with Locked made immutable by chattr, and closes its error box.
+	Private Sub UninstallWithImmutable(Locked As String)
+		Process.Start("chattr", "+i """ & Locked & """").WaitForExit()
+		Try
+			RunAndCloseBox("/p " & ProductName, ProductName)
+		Finally
+			Process.Start("chattr", "-i """ & Locked & """").WaitForExit()
+		End Try
+	End Sub
+
 	<Fact>
 	Public Sub UninstallRemovesFolderEntryAndShortcut()
 		File.WriteAllText(Path.Combine(Desktop, ProductName & ".lnk"), "")
 		File.WriteAllText(Path.Combine(Desktop, "Other.lnk"), "")
+		Registry.LocalMachine.CreateSubKey(UninstallKey & ProductName & "\Child").Close()
 
 		Assert.Equal(0, RunAndCloseBox("/p " & ProductName, ProductName & " UnInstall"))
 
@@ -77,12 +88,17 @@ Public Class UnInstallTests
 	<Fact>
 	Public Sub FolderThatCannotBeDeletedKeepsEntry()
 		Dim locked = Path.Combine(InstallFolder, "a.txt")
-		Process.Start("chattr", "+i """ & locked & """").WaitForExit()
-		Try
-			RunAndCloseBox("/p " & ProductName, ProductName)
-		Finally
-			Process.Start("chattr", "-i """ & locked & """").WaitForExit()
-		End Try
+		UninstallWithImmutable(locked)
+
+		Assert.True(EntryExists())
+	End Sub
+
+	' Mono keeps each key as a folder under /etc/mono/registry; an immutable one can't be deleted.
+	<Fact>
+	Public Sub EntryThatCannotBeDeletedIsNotReportedUninstalled()
+		Registry.LocalMachine.CreateSubKey(UninstallKey & ProductName & "\Child").Close()
+		Dim locked = "/etc/mono/registry/LocalMachine/" & (UninstallKey & ProductName).ToLower().Replace("\", "/") & "/child"
+		UninstallWithImmutable(locked)
 
 		Assert.True(EntryExists())
 	End Sub
