@@ -45,14 +45,12 @@ Partial Class frmUninstall
 		Dim strDesktop As String
 		Dim strCommonAppData As String
 		Dim StartDirectory As String
-		Dim CommandLine As String = ""
 
 		If Environment.CommandLine.Length = 0 Then
 			Me.Close()
 			End
 		End If
 
-		CommandLine = Environment.CommandLine.ToString()
 		' The window is shown inside Load so it is visible before the blocking deletions
 		' start.
 		Show()
@@ -123,7 +121,6 @@ Partial Class frmUninstall
 			End Try
 			rkey.Close()
 		End If
-		strMainMenu = ""
 
 		Dim WshShell As Object
 		WshShell = CreateObject("WScript.Shell")
