@@ -39,7 +39,7 @@ Partial Class frmUninstall
 	Private msProductName As String
 	Private msInstallLocation As String = ""
 	Private Sub frmUninstall_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-		Dim vIndex As Char
+		Dim vSeparator As Char
 		Dim rkey As Microsoft.Win32.RegistryKey
 		Dim strMainMenu As String
 		Dim strDesktop As String
@@ -54,7 +54,7 @@ Partial Class frmUninstall
 		' The window is shown inside Load so it is visible before the blocking deletions
 		' start.
 		Show()
-		vIndex = "*"
+		vSeparator = "*"
 
 		Try
 			Dim strcmd As String
@@ -63,9 +63,9 @@ Partial Class frmUninstall
 			' Element 1 is the text after the first "/p " or "/P ". For example, "un.exe" /p
 			' Info becomes "un.exe" *Info, which gives "Info". A missing switch throws here,
 			' and anything after a later "*" is dropped.
-			strcmd = strcmd.Replace("/p ", vIndex)
-			strcmd = strcmd.Replace("/P ", vIndex)
-			msProductName = strcmd.Split(vIndex)(1)
+			strcmd = strcmd.Replace("/p ", vSeparator)
+			strcmd = strcmd.Replace("/P ", vSeparator)
+			msProductName = strcmd.Split(vSeparator)(1)
 		Catch ex As Exception
 			MsgBox("Path Not Found: " & ex.Message, MsgBoxStyle.Critical, "DevInfo 5.0")
 			System.Windows.Forms.Application.Exit()
