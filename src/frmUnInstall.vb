@@ -100,7 +100,7 @@ Partial Class frmUninstall
 					' the uninstall can be run again.
 					System.IO.Directory.Delete(msInstallLocation, True)
 				Catch ex As Exception
-					MsgBox("One of the files is in use from the location " & msInstallLocation & Chr(13) & Chr(10) & ". Kindly run the UnInstall later. " & ex.Message, MsgBoxStyle.Critical, msProductName)
+					MsgBox("One of the files is in use from the location " & msInstallLocation & vbCrLf & ". Kindly run the UnInstall later. " & ex.Message, MsgBoxStyle.Critical, msProductName)
 					System.Windows.Forms.Application.Exit()
 					End
 				End Try
